@@ -13,6 +13,7 @@ Public Class EcuDefinations
     Dim _ramAddressStart As String
     Dim _romAddressStart As String
     Dim _dataSegmentSize As String
+    Dim _romMutTableAddress As String
 
     Public Property ramAddressStart() As String
         Get
@@ -38,6 +39,15 @@ Public Class EcuDefinations
         End Get
         Set(ByVal value As String)
             _dataSegmentSize = value
+        End Set
+    End Property
+
+    Public Property romMutTableAddress() As String
+        Get
+            Return _romMutTableAddress
+        End Get
+        Set(ByVal value As String)
+            _romMutTableAddress = value
         End Set
     End Property
 
@@ -221,7 +231,7 @@ Public Class EcuDefinations
         Return tempreturn
     End Function
 
-    Public Function requestAt(ByVal index As Integer) As EvoLiveMap.Requests
+    Public Function requestAt(ByVal index As Integer) As Requests
         If index < (_requestList.Count) Then
             Return CType(requests.Item(index), Requests)
         Else

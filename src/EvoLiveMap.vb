@@ -41,6 +41,7 @@ Public Partial Class EvoLiveMap
     Private rpmReqIdx As Byte
     Private ldReqIdx As Byte
     Private ignTableIdx As Byte
+    Private mutTableIdx As Byte
     Private fuelTableIndex As Byte
     Private tpsReqIdx As Byte
 
@@ -50,6 +51,19 @@ Public Partial Class EvoLiveMap
 
     Private statusLabelTimer As DateTime
     Private statusLabelLife As TimeSpan
+
+    Public Sub New()
+        InitializeComponent()
+
+        ZedGraphControl1 = New ZedGraphControl
+        calc = New mcCalc
+        txtRequestsLogged = New System.Collections.ArrayList
+        dmaIO = New EvoDMAIO
+        dgvAutoSmoothing = New garsanoDataGridView
+        dtAutoSmoothing = New DataTable
+        ' A status message stays this long before Timer1 clears it.
+        statusLabelLife = TimeSpan.FromSeconds(5)
+    End Sub
 
     ''' <summary>
     ''' Saves the settings and the current ECU definition on close; FileMode.Create replaces any
@@ -115,6 +129,8 @@ Public Partial Class EvoLiveMap
             ProgramSettings = New Settings
 
         End If
+        ' GetAsyncKeyState is a Windows call, so the hot key timer runs only when a key is set.
+        hotkeyTimer.Enabled = ProgramSettings.hotKey <> Keys.None
 
         Me.Show()
         ' When the ECU is not marked as default, the user confirms it in LoadECUDialog first.
@@ -245,9 +261,9 @@ Public Partial Class EvoLiveMap
 
         With currentEcuSettings.tableAt(tpIndex)
 
-            ' MUT REQUESTS cells hold hex text, so its columns are String; the other tables use
-            ' Double.
-            If UCase(.name) = "MUT REQUESTS" Then
+            ' MUT REQUESTS cells and tables scaled with "xh" hold hex text, so their columns are
+            ' String; the other tables use Double.
+            If UCase(.name) = "MUT REQUESTS" OrElse .scalingToDisplay.IndexOf("xh") <> -1 Then
                 For j As Integer = 0 To .totalXElement - 1
                     dt.Columns.Add(New DataColumn(.xElementAt(j), GetType(String)))
                 Next
@@ -364,6 +380,10 @@ Public Partial Class EvoLiveMap
 
             If LCase(currentEcuSettings.tableAt(i).name) = "fuel" Then
                 fuelTableIndex = i
+            End If
+
+            If LCase(currentEcuSettings.tableAt(i).name) = "mut requests" Then
+                mutTableIdx = i
             End If
         Next
     End Sub
@@ -596,6 +616,7 @@ Public Partial Class EvoLiveMap
             ElseIf SettingsDialog.cmbHotKey.Text = "End" Then
                 ProgramSettings.hotKey = System.Windows.Forms.Keys.End
             End If
+            hotkeyTimer.Enabled = ProgramSettings.hotKey <> Keys.None
 
             ' Saved under the ID just chosen, so changing the ID writes the loaded definition
             ' under the new name.
@@ -605,6 +626,29 @@ Public Partial Class EvoLiveMap
         Else
             ' Cancel reloads the definition from disk.
             loadCurrentEcu(currentStartupDirectory & ProgramSettings.xmlDefDirectory & ProgramSettings.currentEcuID & ".xml")
+        End If
+    End Sub
+
+    Private Sub StartStopButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles StartStopButton.Click
+        If StartStopButton.Text = "Start" Then
+            ' The DMA request reads each value through the addresses in the MUT REQUESTS table.
+            Dim mutTable As Tables = currentEcuSettings.tableAt(mutTableIdx)
+            dmaIO.intialValues(currentEcuSettings.requests, ProgramSettings.loggingDirectory, ProgramSettings.baudrate, mutTable.address0 & mutTable.address1 & mutTable.address2 & mutTable.address3, currentEcuSettings.maxRequestsID, ProgramSettings.mutSleep, True, ProgramSettings.FTDIDeviceID)
+
+            Dim loggingThread As New Threading.Thread(AddressOf dmaIO.StartLoggingDMA)
+            loggingThread.IsBackground = True
+            loggingThread.Start()
+            ' Timer1 takes status 0 as the end of logging, so it starts only once the thread has
+            ' left it. DoEvents lets through a message the thread sends meanwhile.
+            While loggingThread.IsAlive AndAlso dmaIO.loggerStatus() = 0
+                Application.DoEvents()
+            End While
+
+            toggleStartStopButton()
+            toggleReadWriteButton()
+            Timer1.Enabled = True
+        Else
+            dmaIO.stopThreadPlease()
         End If
     End Sub
 
@@ -819,14 +863,14 @@ Public Partial Class EvoLiveMap
                             setStatusLabelText("Error In Reading Table, at(" & i & "," & j & ")")
                         End Try
                     Else
-                        ' A scaling containing "xh" shows the byte as hex text instead of
-                        ' evaluating it.
-                        If ramBuffer(displacement + 3) < 16 Then
-                            dt.Rows(j)(i) = "0" & Hex(ramBuffer(displacement))
-                        Else
-                            dt.Rows(j)(i) = Hex(ramBuffer(displacement))
+                        ' A scaling containing "xh" shows each byte as two hex digits instead of
+                        ' evaluating it: one byte a cell for Uint8, two for Uint16.
+                        dt.Rows(j)(i) = Hex(ramBuffer(displacement)).PadLeft(2, "0"c)
+                        displacement += 1
+                        If Not currentEcuSettings.tableAt(tableIndex).isUint8 Then
+                            dt.Rows(j)(i) = dt.Rows(j)(i) & Hex(ramBuffer(displacement)).PadLeft(2, "0"c)
+                            displacement += 1
                         End If
-
                     End If
                 Next
             Next
@@ -944,6 +988,11 @@ Public Partial Class EvoLiveMap
         End If
         dmaIO.writeToRam(ramStartAddress, bytesToWrite)
 
+        ' Save Map To Rom also puts the bytes into a new numbered copy of the ROM file, at the
+        ' offset that maps the table's RAM address back into the file, as Rom2Ram maps it forward.
+        If ProgramSettings.saveToEcuHexFile Then
+            UTIL_saveUpdatedEcuFile(ProgramSettings.currentEcuHexFileLocation, CInt(Val("&H" & currentEcuSettings.romAddressStart) + Val("&H" & ramStartAddress) - Val("&H" & currentEcuSettings.ramAddressStart)), bytesToWrite)
+        End If
 
     End Sub
     Private Sub cmdRom2Ram_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdRom2Ram.Click
@@ -1288,7 +1337,8 @@ Public Partial Class EvoLiveMap
         Dim tableIndex As Integer = tabLiveMaps.SelectedIndex - CONSTInfoTabCount
         If tableIndex > 0 Then
             Dim table As Tables = currentEcuSettings.tableAt(tableIndex)
-            If Not IsDBNull(e.Value) And IsNumeric(e.Value) Then
+            ' Hex text, as in MUT REQUESTS and "xh" tables, is shown as it is.
+            If Not IsDBNull(e.Value) And Not TypeOf e.Value Is String And IsNumeric(e.Value) Then
                 Dim value As Single
                 Try
                     value = CSng(e.Value)

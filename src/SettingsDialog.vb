@@ -215,7 +215,7 @@ Public Class SettingsDialog
         dtRequests = New System.Data.DataTable
         cmbCurrentXML.Items.Clear()
         lstTables.Items.Clear()
-        loadXMLFileNames()
+        loadXMLFileNames(cmbCurrentXML)
 
         txtLogsLocation.Text = EvoLiveMap.ProgramSettings.loggingDirectory
         txtBaudRate.Text = EvoLiveMap.ProgramSettings.baudrate.ToString
@@ -290,7 +290,7 @@ Public Class SettingsDialog
         setupHandlersForEvents()
     End Sub
 
-    Private Sub loadXMLFileNames()
+    Public Shared Sub loadXMLFileNames(ByVal cmbXML As ComboBox)
         Dim strDirectory As String
         Dim outname() As String
 
@@ -303,7 +303,7 @@ Public Class SettingsDialog
             If File.Extension.ToUpper.Equals(".XML") Then
                 ' Only the text before the first dot is listed, so "a.b.xml" appears as "a".
                 outname = File.Name.Split(".")
-                cmbCurrentXML.Items.Add(outname(0))
+                cmbXML.Items.Add(outname(0))
             End If
         Next
     End Sub

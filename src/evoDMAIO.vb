@@ -538,6 +538,8 @@ Public Class EvoDMAIO
             _ramAddress = ramAddress
             writeRamDMA()
             endFTDIPort()
+            ' openFTDIPort marked the link as running; with the port closed it is stopped again.
+            _CurrentlyLogging = LoggerStatusEnum.Stopped
             RaiseEvent messageEvent("Ram Written to")
         Else
             RaiseEvent messageEvent("Stop Logger First")
