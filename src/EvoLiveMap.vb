@@ -1106,8 +1106,8 @@ Public Partial Class EvoLiveMap
         'Get clipboard contents.
         Dim txt As String = Clipboard.GetText
 
-        'Split at vbCr (0X0D carriage return) to get the lines of the text.
-        Dim lines() As String = txt.Split(ControlChars.Cr)
+        'Split at the line breaks (CR LF on Windows, LF under Mono) to get the lines of the text.
+        Dim lines() As String = txt.Split(New String() {vbCrLf, vbLf, vbCr}, StringSplitOptions.None)
         y = 0
         x = 0
 
@@ -1146,8 +1146,8 @@ Public Partial Class EvoLiveMap
         'Get clipboard contents.
         Dim txt As String = Clipboard.GetText
 
-        'Split at vbCr (0X0D carriage return) to get the lines of the text.
-        Dim lines() As String = txt.Split(ControlChars.Cr)
+        'Split at the line breaks (CR LF on Windows, LF under Mono) to get the lines of the text.
+        Dim lines() As String = txt.Split(New String() {vbCrLf, vbLf, vbCr}, StringSplitOptions.None)
         ' Pasting starts at the current cell instead of the top left.
         y = dest.CurrentCell.RowIndex
         x = dest.CurrentCell.ColumnIndex

@@ -140,13 +140,6 @@ Module TestHelpers
         Assert.True(handled, "no dialog opened")
     End Sub
 
-    ''' <summary>Closes a message box and returns its text.</summary>
-    Public Function CloseMessageBox(box As Form) As String
-        Dim text As String = String.Join("|", AllControls(box).Select(Function(c) c.Text))
-        box.Close()
-        Return text
-    End Function
-
     Public Function AllControls(parent As Control) As IEnumerable(Of Control)
         Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
     End Function
