@@ -54,6 +54,8 @@ Public Class RamTests
             f.cmdRom2Ram.PerformClick()
             f.ProgramSettings.currentEcuHexFileLocation = WriteRom("second.bin", &H40, 10, 12, 14, 16)
             f.cmdRom2Ram.PerformClick()
+            Assert.Equal("Ram Written to", f.lblStatus.Text)
+            Assert.Equal(0, f.dmaIO.loggerStatus())
             StartLogging(f)
             Assert.Equal({5.0, 7.0, 6.0, 8.0}, Cells(ReadTable(f, FuelTable)))
         Finally
