@@ -276,7 +276,6 @@ Partial Class SettingsDialog
         '
         Me.chkSaveMapToRom.AutoSize = True
         Me.chkSaveMapToRom.CheckAlign = System.Drawing.ContentAlignment.MiddleRight
-        Me.chkSaveMapToRom.Enabled = False
         Me.chkSaveMapToRom.Location = New System.Drawing.Point(353, 160)
         Me.chkSaveMapToRom.Name = "chkSaveMapToRom"
         Me.chkSaveMapToRom.Size = New System.Drawing.Size(165, 17)
