@@ -21,9 +21,10 @@ Public Class RamTests
         Dim f = StartProgram()
         Try
             StartLogging(f)
-            SetCells(TableData(f, HexTable), "0A1B", "FF00")
+            SetCells(TableData(f, HexTable), "0012", "FF0A")
             WriteTable(f, HexTable)
-            Assert.Equal({"0A1B", "FF00"}, Cells(ReadTable(f, HexTable)))
+            Assert.Equal({"0012", "FF0A"}, Cells(ReadTable(f, HexTable)))
+            Assert.Equal("0012", TableGrid(f, HexTable)(0, 0).FormattedValue)
         Finally
             CloseProgram()
         End Try

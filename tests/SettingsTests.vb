@@ -50,6 +50,7 @@ Public Class SettingsTests
             Assert.Equal("Need a positive number", sleepError)
             Assert.Equal(3, f.ProgramSettings.mutSleep)
             Assert.Equal(Keys.F9, f.ProgramSettings.hotKey)
+            Assert.True(f.hotkeyTimer.Enabled)
             Assert.Equal("FFFF9000", f.currentEcuSettings.ramAddressStart)
             Assert.True(File.Exists(Path.Combine("definitions", "Renamed.xml")))
         Finally

@@ -6,6 +6,7 @@ Public Class StartTests
             Assert.Equal({"Live Graph", "Auto Smoothing", "MUT Requests", "Fuel", "Ignition", "Boost", "Hex", "DEAD"},
                          f.tabLiveMaps.TabPages.Cast(Of TabPage)().Select(Function(p) p.Text).ToArray())
             Assert.Equal(3, f.panelLog2Screen.Controls.OfType(Of TextBox)().Count())
+            Assert.False(f.hotkeyTimer.Enabled)
             f.ProgramSettings.mutSleep = 7
             f.currentEcuSettings.ecuID = "Changed"
         Finally
