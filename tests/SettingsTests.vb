@@ -1,8 +1,7 @@
 Public Class SettingsTests
-    Private Function ShowSettings(f As Global.EvoLiveMap.EvoLiveMap, handler As Action(Of SettingsDialog)) As Boolean
+    Private Sub ShowSettings(f As Global.EvoLiveMap.EvoLiveMap, handler As Action(Of SettingsDialog))
         WithModal(Sub() f.SettingsButton.PerformClick(), Sub(dlg) handler(CType(dlg, SettingsDialog)))
-        Return True
-    End Function
+    End Sub
 
     <Fact>
     Public Sub FirstStartAsksForTheEcuAndSetAsDefaultSkipsTheQuestionNextTime()
