@@ -51,6 +51,7 @@ Public Partial Class EvoLiveMap
 
     Private statusLabelTimer As DateTime
     Private statusLabelLife As TimeSpan
+    Private hotKeyWasDown As Boolean
 
     Public Sub New()
         InitializeComponent()
@@ -389,7 +390,7 @@ Public Partial Class EvoLiveMap
     End Sub
 
     Private Sub loadCurrentEcu(ByVal fileName As String)
-        Dim fs As System.IO.FileStream
+        Dim fs As System.IO.FileStream = Nothing
         'Open a file for reading
         Try
 
@@ -399,6 +400,7 @@ Public Partial Class EvoLiveMap
             currentEcuSettings = CType(s.Deserialize(fs), EcuDefinations)
             fs.Close()
         Catch ex As Exception
+            If Not fs Is Nothing Then fs.Close()
             MsgBox("Error In Loading File, Loading Default Ecu Settings")
             currentEcuSettings = New EcuDefinations
             currentEcuSettings.createDefaultDef()
@@ -592,6 +594,7 @@ Public Partial Class EvoLiveMap
             ' The numeric fields go through CInt and CByte, which throw on text that is not a
             ' number.
             ProgramSettings.baudrate = CInt(SettingsDialog.txtBaudRate.Text)
+            Dim loadedEcuID As String = ProgramSettings.currentEcuID
             ProgramSettings.currentEcuHexFileLocation = SettingsDialog.txtHexFileLocation.Text
             ProgramSettings.currentEcuID = SettingsDialog.cmbCurrentXML.Text
             ProgramSettings.currentEcuIsDefault = SettingsDialog.chkCurrentEcuDefault.Checked
@@ -618,9 +621,15 @@ Public Partial Class EvoLiveMap
             End If
             hotkeyTimer.Enabled = ProgramSettings.hotKey <> Keys.None
 
-            ' Saved under the ID just chosen, so changing the ID writes the loaded definition
-            ' under the new name.
-            saveCurrentEcu(currentStartupDirectory & ProgramSettings.xmlDefDirectory & ProgramSettings.currentEcuID & ".xml")
+            ' Choosing another ID whose definition exists keeps the edits under the loaded ID and
+            ' loads that definition. Otherwise the loaded definition is saved under the ID just
+            ' chosen, so a new name writes it under that name.
+            If loadedEcuID <> ProgramSettings.currentEcuID And File.Exists(currentStartupDirectory & ProgramSettings.xmlDefDirectory & ProgramSettings.currentEcuID & ".xml") Then
+                saveCurrentEcu(currentStartupDirectory & ProgramSettings.xmlDefDirectory & loadedEcuID & ".xml")
+                loadCurrentEcu(currentStartupDirectory & ProgramSettings.xmlDefDirectory & ProgramSettings.currentEcuID & ".xml")
+            Else
+                saveCurrentEcu(currentStartupDirectory & ProgramSettings.xmlDefDirectory & ProgramSettings.currentEcuID & ".xml")
+            End If
             setupWindows()
             workoutRequestTableIndexes()
         Else
@@ -806,13 +815,12 @@ Public Partial Class EvoLiveMap
             For i As Integer = 0 To currentEcuSettings.tableAt(tableIndex).totalYElement - 1
                 For j As Integer = 0 To currentEcuSettings.tableAt(tableIndex).totalXElement - 1
                     weirdString = ""
-                    ' Only bytes 2 and 3 of each 4-byte entry are shown, and only the second is
-                    ' padded to two digits. Bytes 1A and 05 give "1A05"; bytes 05 and 1A give
-                    ' "51A".
+                    ' Only bytes 2 and 3 of each 4-byte entry are shown, each padded to two
+                    ' digits. Bytes 1A and 05 give "1A05"; bytes 05 and 1A give "051A".
                     If ramBuffer(displacement + 3) < 16 Then
-                        weirdString = Hex(ramBuffer(displacement + 2)) & "0" & Hex(ramBuffer(displacement + 3))
+                        weirdString = Hex(ramBuffer(displacement + 2)).PadLeft(2, "0"c) & "0" & Hex(ramBuffer(displacement + 3))
                     Else
-                        weirdString = Hex(ramBuffer(displacement + 2)) & Hex(ramBuffer(displacement + 3))
+                        weirdString = Hex(ramBuffer(displacement + 2)).PadLeft(2, "0"c) & Hex(ramBuffer(displacement + 3))
                     End If
                     dt.Rows(i)(j) = weirdString
                     displacement = displacement + 4
@@ -1057,10 +1065,13 @@ Public Partial Class EvoLiveMap
     End Sub
 
     Private Sub hotkeyTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles hotkeyTimer.Tick
-        ' Any non-zero result counts as a press.
-        If GetAsyncKeyState(ProgramSettings.hotKey) Then
+        ' Any non-zero result counts as the key being down. Only the tick where it goes down
+        ' toggles, so holding the key toggles once.
+        Dim keyDown As Boolean = GetAsyncKeyState(ProgramSettings.hotKey) <> 0
+        If keyDown And Not hotKeyWasDown Then
             StartStopButton_Click(0, EventArgs.Empty)
         End If
+        hotKeyWasDown = keyDown
     End Sub
 
     Public Sub evoDMIO_messageEventHandler(ByVal message As String) Handles dmaIO.messageEvent
@@ -1335,7 +1346,7 @@ Public Partial Class EvoLiveMap
 
     Public Sub GarsanoCellFormatting(ByVal sender As Object, ByVal e As DataGridViewCellFormattingEventArgs)
         Dim tableIndex As Integer = tabLiveMaps.SelectedIndex - CONSTInfoTabCount
-        If tableIndex > 0 Then
+        If tableIndex >= 0 Then
             Dim table As Tables = currentEcuSettings.tableAt(tableIndex)
             ' Hex text, as in MUT REQUESTS and "xh" tables, is shown as it is.
             If Not IsDBNull(e.Value) And Not TypeOf e.Value Is String And IsNumeric(e.Value) Then

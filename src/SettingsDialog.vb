@@ -115,9 +115,9 @@ Public Class SettingsDialog
             EvoLiveMap.currentEcuSettings.romAddressStart = txtRomAddr.Text
             EvoLiveMap.currentEcuSettings.ramAddressStart = txtRam.Text
             ' Only the table currently on screen is saved here. Edits to earlier tables were
-            ' already stored when the selection moved away from them. With no selection (-1),
-            ' nothing is saved.
-            saveCurrentTableSettings(lstTables.SelectedIndex)
+            ' already stored when the selection moved away from them. With no table on screen
+            ' (-1), nothing is saved.
+            saveCurrentTableSettings(prevSelectedTableIndex)
 
             Me.DialogResult = DialogResult.OK
             ' The table is disposed and cleared on close. Load creates a fresh one each time the
@@ -140,10 +140,16 @@ Public Class SettingsDialog
                         Exit Sub
                     End If
                 Next
+                ' The address box may never have had focus, so its Validating may not have run.
+                If Not IsHex(txtAddr0.Text) Or txtAddr0.TextLength <> 8 Then
+                    MsgBox("Not a Valid Hex Address")
+                    txtAddr0.Select()
+                    Exit Sub
+                End If
                 newTable.name = txtTableName.Text
                 ' The 8-character address is split into four 2-character bytes, for example
                 ' "0008A1C4" gives "00", "08", "A1" and "C4". Substring needs at least 8
-                ' characters, which txtAddr0_Validating demands.
+                ' characters, which the check above demands.
                 newTable.address0 = txtAddr0.Text.Substring(0, 2)
                 newTable.address1 = txtAddr0.Text.Substring(2, 2)
                 newTable.address2 = txtAddr0.Text.Substring(4, 2)
@@ -200,7 +206,8 @@ Public Class SettingsDialog
     End Sub
 
     Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
-        ' In "Save Table" mode, Cancel only leaves that mode and the dialog stays open.
+        ' In "Save Table" mode, Cancel only leaves that mode, puts the selected table back on
+        ' screen, and the dialog stays open.
         If OK_Button.Text = "OK" Then
             Me.DialogResult = DialogResult.Cancel
             dtRequests.Dispose()
@@ -208,6 +215,10 @@ Public Class SettingsDialog
             Me.Close()
         Else
             OK_Button.Text = "OK"
+            txtTableName.Enabled = False
+            lstTables.Enabled = True
+            prevSelectedTableIndex = -1
+            If lstTables.SelectedIndex >= 0 Then lstTables_SelectedIndexChanged(0, System.EventArgs.Empty)
         End If
     End Sub
 
@@ -355,6 +366,8 @@ Public Class SettingsDialog
     End Sub
 
     Private Sub btnAddTable_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAddTable.Click
+        ' Edits to the table on screen are kept before the screen is cleared.
+        saveCurrentTableSettings(prevSelectedTableIndex)
         clearTablesScreen()
         txtTableName.Enabled = True
         txtTableName.Select()
@@ -364,7 +377,7 @@ Public Class SettingsDialog
     End Sub
 
     Private Sub btnRemoveTable_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRemoveTable.Click
-        If lstTables.SelectedIndex > 0 Then
+        If lstTables.SelectedIndex >= 0 Then
             If MsgBox("Are you sure you want to delete the current table", MsgBoxStyle.YesNo, "Delete Table") = MsgBoxResult.Yes Then
                 ' prevSelectedTableIndex is reset before RemoveAt because removing the selected
                 ' item raises SelectedIndexChanged. With -1, that handler saves nothing instead of
@@ -379,8 +392,8 @@ Public Class SettingsDialog
     Private Sub lstTables_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstTables.SelectedIndexChanged
         Dim i, index, iX, iY As Integer
         ' While a new table is being entered the list is disabled, and selection changes are
-        ' ignored.
-        If lstTables.Enabled = True Then
+        ' ignored, as they are once the last table is removed.
+        If lstTables.Enabled = True And lstTables.Items.Count > 0 Then
 
             ' The new table is still unsaved. OK saves it through the "Save Table" path, and
             ' Cancel drops it and clears the screen.
@@ -431,7 +444,7 @@ Public Class SettingsDialog
 
             txtAddr0.Select()
             ' This records which table the screen now holds, for the next save.
-            prevSelectedTableIndex = lstTables.SelectedIndex
+            prevSelectedTableIndex = index
 
         End If
     End Sub
@@ -544,14 +557,14 @@ Public Class SettingsDialog
             End If
         ElseIf DataGridViewRequests.Columns(e.ColumnIndex).Name = "Rounding" Then
             If Not e.FormattedValue Is Nothing Then
-                If Not Char.IsDigit(e.FormattedValue.ToString) And Val(e.FormattedValue.ToString) >= 0 Then
+                If Not IsNumeric(e.FormattedValue) OrElse Val(e.FormattedValue.ToString) < 0 Then
                     DataGridViewRequests.Rows(e.RowIndex).ErrorText = "Enter Positive Number"
                     e.Cancel = True
                 End If
             End If
         ElseIf DataGridViewRequests.Columns(e.ColumnIndex).Name = "Graph Multiplier" Then
             If Not e.FormattedValue Is Nothing Then
-                If Not Char.IsDigit(e.FormattedValue.ToString) And Val(e.FormattedValue.ToString) >= 0 Then
+                If Not IsNumeric(e.FormattedValue) OrElse Val(e.FormattedValue.ToString) < 0 Then
                     DataGridViewRequests.Rows(e.RowIndex).ErrorText = "Enter Positive Number"
                     e.Cancel = True
                 End If

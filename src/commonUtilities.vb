@@ -118,8 +118,9 @@ Module CommonUtilities
                                 ByRef kcLoadIndex As Integer, _
                                 ByRef kcRPMIndex As Integer)
         Dim x As Integer, curr As Integer, prev As Integer
-        kcLoadIndex = 0
-        kcRPMIndex = 0
+        ' A value at or above the last breakpoint keeps the last index.
+        kcLoadIndex = table.totalXElement - 1
+        kcRPMIndex = table.totalYElement - 1
         'Find current load index
         For x = 0 To table.totalXElement - 1
             curr = CInt(table.xElementAt(x))

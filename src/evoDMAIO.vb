@@ -113,7 +113,7 @@ Public Class EvoDMAIO
                 End If
             End If
             ' RAM requests are serviced between table polls, so their traffic never interleaves
-            ' with a poll on the same port. Only this loop services them.
+            ' with a poll on the same port.
             If _specialRequest = SpecialRequestEnum.ReadRam Then
                 readRamDMA()
                 ' The caller's tempData comes back unchanged alongside a copy of the bytes read.
@@ -197,6 +197,8 @@ Public Class EvoDMAIO
                 End Try
             Next
             rwlResults.ExitWriteLock()
+            ' This skips logging a pass that a stop or a failed read left incomplete.
+            If _stopThreadCMD Then Exit While
             If _saveToDisk Then
                 addRequestsToSBBuffer()
                 If outpBuffer.Length > SB_MAX_CAPACITY Then
@@ -207,10 +209,20 @@ Public Class EvoDMAIO
                     outpBuffer = New System.Text.StringBuilder
                 End If
             End If
+            ' RAM requests are serviced between passes, as in StartLoggingDMA.
+            If _specialRequest = SpecialRequestEnum.ReadRam Then
+                readRamDMA()
+                RaiseEvent resultsReadEvent(RWBuffer, _tempData)
+                _specialRequest = SpecialRequestEnum.None
+            ElseIf _specialRequest = SpecialRequestEnum.WriteRam Then
+                writeRamDMA()
+                RaiseEvent messageEvent("Ram Written Succesfully")
+                _specialRequest = SpecialRequestEnum.None
+            End If
         End While
         _CurrentlyLogging = LoggerStatusEnum.Stopped
         endFTDIPort()
-        outpBuffer.AppendLine()
+        If Not outpBuffer Is Nothing Then outpBuffer.AppendLine()
         closeLogger()
 
 
@@ -320,7 +332,11 @@ Public Class EvoDMAIO
 
     Private Sub closeLogger()
         If Not (Logger Is Nothing) Then
-            ' Whatever is still buffered is written before the file closes.
+            ' A background write still running finishes first, and then whatever is still
+            ' buffered is written before the file closes.
+            While (Not arLogger Is Nothing) AndAlso (Not arLogger.IsCompleted)
+                Sleep(5)
+            End While
             If (Not outpBuffer Is Nothing) Then Logger.Write(outpBuffer.ToString)
             Logger.Close()
         End If
@@ -474,6 +490,8 @@ Public Class EvoDMAIO
                 endFTDIPort()
                 _CurrentlyLogging = LoggerStatusEnum.Stopped
                 closeLogger()
+                ' The logging loop ends after this pass; port and log file are already closed.
+                _stopThreadCMD = True
                 Return 0
             End If
             ' The reply is the second of the two bytes read.
@@ -536,10 +554,13 @@ Public Class EvoDMAIO
             ReDim _RWbuffer(data.Count - 1)
             _RWbuffer = CType(data.Clone, Byte())
             _ramAddress = ramAddress
-            writeRamDMA()
-            endFTDIPort()
-            ' openFTDIPort marked the link as running; with the port closed it is stopped again.
-            _CurrentlyLogging = LoggerStatusEnum.Stopped
+            Try
+                writeRamDMA()
+            Finally
+                endFTDIPort()
+                ' openFTDIPort marked the link as running; with the port closed it is stopped again.
+                _CurrentlyLogging = LoggerStatusEnum.Stopped
+            End Try
             RaiseEvent messageEvent("Ram Written to")
         Else
             RaiseEvent messageEvent("Stop Logger First")

@@ -8,9 +8,9 @@ Public Class RamTests
             WriteTable(f, BoostTable)
             Assert.Equal({-100.0, 300.0, 0.0, 1000.0}, Cells(ReadTable(f, BoostTable)))
 
-            SetCells(TableData(f, MutTable), "80A0", "80A1", "8005", "FF10")
+            SetCells(TableData(f, MutTable), "80A0", "80A1", "0805", "FF10")
             WriteTable(f, MutTable)
-            Assert.Equal({"80A0", "80A1", "8005", "FF10"}, Cells(ReadTable(f, MutTable)))
+            Assert.Equal({"80A0", "80A1", "0805", "FF10"}, Cells(ReadTable(f, MutTable)))
         Finally
             CloseProgram()
         End Try

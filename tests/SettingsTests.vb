@@ -95,24 +95,31 @@ Public Class SettingsTests
         End Try
     End Sub
 
+    Private Sub Answer(box As Form, button As String)
+        AllControls(box).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = button).PerformClick()
+    End Sub
+
     <Fact>
     Public Sub TheEcuTabAddsATableAndKeepsEditsWhenSwitchingTables()
         Dim f = StartProgram()
         Try
             ShowSettings(f, Sub(d)
                                 d.SettingsTab.SelectedTab = d.SettingsTabEcu
+                                d.lstTables.SelectedIndex = FuelTable
+                                d.txtScalingDisplay.Text = "x/4"
                                 d.btnAddTable.PerformClick()
                                 d.txtTableName.Text = "Spark"
+                                WithModal(Sub() d.OK_Button.PerformClick(), Sub(box) Answer(box, "OK"))
+                                Assert.Equal(6, f.currentEcuSettings.totalTables)
                                 d.txtAddr0.Text = "FFFF8090"
                                 d.lstXElements.Items.Add("10")
                                 d.lstYElements.Items.Add("500")
                                 d.cmbDataType.SelectedIndex = 1
                                 d.chkFlipper.Checked = True
                                 d.OK_Button.PerformClick()
-                                d.lstTables.SelectedIndex = FuelTable
-                                d.txtScalingDisplay.Text = "x/4"
-                                d.cmbRounding.SelectedIndex = 2
                                 d.lstTables.SelectedIndex = IgnitionTable
+                                d.cmbRounding.SelectedIndex = 2
+                                d.lstTables.SelectedIndex = FuelTable
                                 d.OK_Button.PerformClick()
                             End Sub)
             Dim spark As Tables = f.currentEcuSettings.tableAt(6)
@@ -120,10 +127,63 @@ Public Class SettingsTests
             Assert.False(spark.isUint8)
             Assert.True(spark.isaFlipper)
             Assert.Equal("x/4", f.currentEcuSettings.tableAt(FuelTable).scalingToDisplay)
-            Assert.Equal(2, f.currentEcuSettings.tableAt(FuelTable).roundto)
+            Assert.Equal(2, f.currentEcuSettings.tableAt(IgnitionTable).roundto)
             Assert.Equal("Spark", f.tabLiveMaps.TabPages(8).Text)
         Finally
             CloseProgram()
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheFirstTableCanBeRemovedAndCancellingANewTableKeepsTheShownOne()
+        Dim f = StartProgram()
+        Try
+            ShowSettings(f, Sub(d)
+                                d.SettingsTab.SelectedTab = d.SettingsTabEcu
+                                d.lstTables.SelectedIndex = MutTable
+                                WithModal(Sub() d.btnRemoveTable.PerformClick(), Sub(box) Answer(box, "Yes"))
+                                Assert.Equal("Fuel", d.txtTableName.Text)
+                                d.txtScalingDisplay.Text = "x/8"
+                                d.OK_Button.PerformClick()
+                            End Sub)
+            Assert.Equal({"Fuel", "x/8"}, {f.currentEcuSettings.tableAt(0).name, f.currentEcuSettings.tableAt(0).scalingToDisplay})
+            ShowSettings(f, Sub(d)
+                                d.SettingsTab.SelectedTab = d.SettingsTabEcu
+                                d.lstTables.SelectedIndex = 1
+                                d.btnAddTable.PerformClick()
+                                d.Cancel_Button.PerformClick()
+                                Assert.True(d.lstTables.Enabled)
+                                Assert.Equal("Ignition", d.txtTableName.Text)
+                                d.OK_Button.PerformClick()
+                            End Sub)
+            Assert.Equal({"Ignition", "FFFF8050", "x-20"}, {f.currentEcuSettings.tableAt(1).name, f.currentEcuSettings.tableAt(1).address0 & f.currentEcuSettings.tableAt(1).address1 & f.currentEcuSettings.tableAt(1).address2 & f.currentEcuSettings.tableAt(1).address3, f.currentEcuSettings.tableAt(1).scalingToDisplay})
+        Finally
+            CloseProgram()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ChoosingAnotherEcuLoadsItsDefinitionAndKeepsBothFiles()
+        Dim other As EcuDefinations = TestDefinition()
+        other.ecuID = "OtherEcu"
+        other.ramAddressStart = "FFFF9000"
+        NewWorkFolder()
+        Using fs As New FileStream(Path.Combine("definitions", "OtherEcu.xml"), FileMode.Create)
+            DefinitionSerializer().Serialize(fs, other)
+        End Using
+        Dim f = StartProgram(folderReady:=True)
+        Try
+            ShowSettings(f, Sub(d)
+                                d.cmbCurrentXML.Text = "OtherEcu"
+                                d.OK_Button.PerformClick()
+                            End Sub)
+            Assert.Equal("EvoLiveMap - OtherEcu", f.Text)
+            Assert.Equal("FFFF9000", f.currentEcuSettings.ramAddressStart)
+        Finally
+            CloseProgram()
+        End Try
+        Using fs As New FileStream(Path.Combine("definitions", EcuID & ".xml"), FileMode.Open)
+            Assert.Equal("FFFF8000", CType(DefinitionSerializer().Deserialize(fs), EcuDefinations).ramAddressStart)
+        End Using
     End Sub
 End Class

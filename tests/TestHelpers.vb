@@ -114,7 +114,7 @@ Module TestHelpers
         Dim before As New List(Of Form)(Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Visible))
         Dim t As New Timer With {.Interval = 50}
         Dim handled As Boolean = False
-        Dim failure As Exception = Nothing
+        Dim failure As Exception = Nothing, failedForm As Form = Nothing
         AddHandler t.Tick, Sub()
                                For Each openForm As Form In Application.OpenForms
                                    If openForm.Visible AndAlso openForm.Modal AndAlso Not before.Contains(openForm) Then
@@ -124,6 +124,8 @@ Module TestHelpers
                                            handler(openForm)
                                        Catch ex As Exception
                                            failure = ex
+                                           failedForm = openForm
+                                           openForm.DialogResult = DialogResult.Cancel
                                            openForm.Close()
                                        End Try
                                        Exit For
@@ -136,7 +138,11 @@ Module TestHelpers
         Finally
             t.Dispose()
         End Try
-        If failure IsNot Nothing Then Throw New Exception("in the dialog: " & failure.Message, failure)
+        If failure IsNot Nothing Then
+            ' A fresh default instance for the next test.
+            failedForm.Dispose()
+            Throw New Exception("in the dialog: " & failure.Message, failure)
+        End If
         Assert.True(handled, "no dialog opened")
     End Sub
 
