@@ -51,10 +51,10 @@ Public Class OfflineDataDefinationSelector
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Private Sub OK_Button_Click(ByVal sender As Object, ByVal e As EventArgs) Handles OK_Button.Click
-        ' A negative required index in the list cancels the dialog and drops the alternate list.
-        ' After this, getSelectedIndexListRef returns Nothing only if the alternate list had
-        ' already been chosen.
-        If _altIndexList.LogTimeRequestIndex < 0 Or _altIndexList.RPMRequestIndex < 0 Or _altIndexList.TPSRequestIndex < 0 Then 'mandatory up
+        ' A required field left on "None", which would store a negative index, cancels the dialog
+        ' and drops the alternate list. After this, getSelectedIndexListRef returns Nothing only
+        ' if the alternate list had already been chosen.
+        If cmbTimeIdx.SelectedIndex < 1 Or cmbRPMIdx.SelectedIndex < 2 Or cmbTPSIdx.SelectedIndex < 2 Then 'mandatory up
             _altIndexList = Nothing
             Me.DialogResult = Windows.Forms.DialogResult.Cancel
             Exit Sub
@@ -194,11 +194,12 @@ Public Class OfflineDataDefinationSelector
     ''' <remarks></remarks>
     Private Function isPrimaryOK() As Boolean
         isPrimaryOK = False
-        ' Passes only when the first header is LogEntrySeconds in any case, and the header at
-        ' RPMRequestIndex + 1 starts with the main list's RPM name. Only that prefix is compared,
-        ' so extra text after the name still matches.
+        ' Passes only when the first header is LogEntrySeconds in any case, and the log has a
+        ' header at RPMRequestIndex + 1 that starts with the main list's RPM name. Only that
+        ' prefix is compared, so extra text after the name still matches.
         If String.Compare(_columnList(0).ToUpper, "LogEntrySeconds".ToUpper) = 0 AndAlso _
-        String.Compare(_columnList(_mainIndexList.RPMRequestIndex + 1).Substring(0, _mainIndexList.RPMRequestString.Length).ToUpper, _mainIndexList.RPMRequestString.ToUpper) = 0 Then 'mandatory up
+        _mainIndexList.RPMRequestIndex + 1 < _columnList.Count AndAlso _
+        _columnList(_mainIndexList.RPMRequestIndex + 1).ToUpper.StartsWith(_mainIndexList.RPMRequestString.ToUpper) Then 'mandatory up
             isPrimaryOK = True
         End If
     End Function
@@ -222,7 +223,7 @@ Public Class OfflineDataDefinationSelector
 
                 ' A new RPM match is taken only while the field is unset or its stored name no
                 ' longer matches. The header test itself ignores case.
-                If _altIndexList.RPMRequestIndex = -1 Or Not String.Compare(_columnList(_altIndexList.RPMRequestIndex + 2), _altIndexList.RPMRequestString) = 0 Then
+                If _altIndexList.RPMRequestIndex = -1 OrElse Not String.Compare(_columnList(_altIndexList.RPMRequestIndex + 1), _altIndexList.RPMRequestString) = 0 Then
                     If String.Compare(_columnList(i).ToUpper, "RPM") = 0 Then
                         ' Non-time fields store the column position minus one. For example, RPM in
                         ' column 5 is stored as 4.
@@ -231,7 +232,7 @@ Public Class OfflineDataDefinationSelector
                     End If
                 End If
 
-                If _altIndexList.TPSRequestIndex = -1 Or Not String.Compare(_columnList(_altIndexList.TPSRequestIndex + 2), _altIndexList.TPSRequestString) = 0 Then
+                If _altIndexList.TPSRequestIndex = -1 OrElse Not String.Compare(_columnList(_altIndexList.TPSRequestIndex + 1), _altIndexList.TPSRequestString) = 0 Then
                     If String.Compare(_columnList(i).ToUpper, "TPS") = 0 Then
                         _altIndexList.TPSRequestIndex = i - 1
                         _altIndexList.TPSRequestString = _columnList(i)

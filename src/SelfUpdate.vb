@@ -18,13 +18,14 @@ Public Class SelfUpdate
          te = New IO.StreamReader(resp.GetResponseStream)
 
          Dim webString As String = te.ReadLine
+         resp.Close()
 
          ' Only the first line counts, and the text before the first | is compared with
-         ' VersionInfo as strings, so "1.10" sorts below "1.9".
+         ' VersionInfo as version numbers, so "1.10" is above "1.9".
          Dim webInfoArray() As String = Split(webString, "|")
 
          'check if the version is greater than current
-         If (webInfoArray(0) > VersionInfo) Then
+         If (New Version(webInfoArray(0)) > New Version(VersionInfo)) Then
             Return True
          Else
             Return False

@@ -314,7 +314,7 @@ Public Class VDRData
             iterateRunningTotal = iterateRunningTotal + tempCalcRatio
 
         Next
-        avGearRatio = iterateRunningTotal / (Me._endPointer - Me._startPointer)
+        avGearRatio = iterateRunningTotal / Me._initialRPM.Count
 
         gearDiffThreeRatio = Math.Abs(Me._currentVDRCarInfo.a3rdGearRatio - avGearRatio)
         gearDiffFourRatio = Math.Abs(Me._currentVDRCarInfo.a4thGearRatio - avGearRatio)
@@ -487,9 +487,10 @@ Public Class VDRData
                             _torqueList.Add(tempRPMSingle, Math.Abs(tempFinalTorque))
 
                         Else
-                            ' Power is converted to kW at 0.746 kW per hp.
+                            ' Power is converted to kW at 0.746 kW per hp, and torque to Nm at
+                            ' 1.35582 Nm per lb-ft.
                             _powerList.Add(tempRPMSingle, Math.Abs(tempFinalHP * 0.746))
-                            _torqueList.Add(tempRPMSingle, Math.Abs(tempFinalTorque * 0.73756))
+                            _torqueList.Add(tempRPMSingle, Math.Abs(tempFinalTorque * 1.35582))
                         End If
                         lastTime = tempTimeSingle
                         lastRPM = tempRPMSingle

@@ -78,6 +78,8 @@ Public Class WBSerialComm
                 currentByte = _comPort.ReadByte()
             Catch ex As Exception
                 currentByte = 0
+                ' A closed port is reopened on the next call, with the waits and the give-up above.
+                closeSerialPort()
             End Try
         Else
             currentByte = 0

@@ -51,6 +51,8 @@ Public Class ZT2SerialComm
                 End If
             Else
                 listOfBytes.Add(currentByte)
+                ' Only the last two bytes matter for finding the next header.
+                If listOfBytes.Count > 2 Then listOfBytes.RemoveAt(0)
                 readAfrAOn = False
             End If
             currentByte = readByte() 'read next byte

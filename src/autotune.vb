@@ -300,8 +300,12 @@ Public Class AutoTune
         If rpmRowIndex = 0 Or loadColumnIndex = 0 Then   'Can happen on startup (RPM = 0 or) or MAP below min cell boundery
             Return 'To stop out of bounds exception
         End If
+        ' A sample at or beyond the last breakpoint is traced on the last row or column, as sitting
+        ' on that breakpoint.
+        rpmRowIndex = Math.Min(rpmRowIndex, _mapTable.totalYElement - 1)
+        loadColumnIndex = Math.Min(loadColumnIndex, _mapTable.totalXElement - 1)
         'Determine whether we are on a border case for RPM or Load
-        If rpmRowIndex > _mapTable.totalYElement - 1 Then
+        If rpmRowIndex = _mapTable.totalYElement - 1 AndAlso rpm >= Val(_mapTable.yElementAt(rpmRowIndex)) Then
             BorderCaseRPM = True
         Else
             If rpm >= _mapTable.yElementAt(rpmRowIndex) Then
@@ -316,7 +320,7 @@ Public Class AutoTune
                 BorderCaseRPM = True
             End If
         End If
-        If loadColumnIndex > _mapTable.totalXElement - 1 Then
+        If loadColumnIndex = _mapTable.totalXElement - 1 AndAlso load >= Val(_mapTable.xElementAt(loadColumnIndex)) Then
             BorderCaseLoad = True
         Else
             If load >= _mapTable.xElementAt(loadColumnIndex) Then
@@ -523,6 +527,10 @@ Public Class AutoTune
     End Sub
     Public Sub closeLogger()
         If ATLogger IsNot Nothing Then
+            ' A background write still running finishes before anything else is written.
+            While arLogger IsNot Nothing AndAlso Not arLogger.IsCompleted
+                System.Threading.Thread.Sleep(5)
+            End While
             If AToutpBuffer IsNot Nothing Then
                 ' Whatever is still in the buffer is written synchronously before the file is
                 ' closed.
