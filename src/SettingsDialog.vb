@@ -143,7 +143,6 @@ Public Class SettingsDialog
                 ' The address box may never have had focus, so its Validating may not have run.
                 If Not IsHex(txtAddr0.Text) Or txtAddr0.TextLength <> 8 Then
                     MsgBox("Not a Valid Hex Address")
-                    txtAddr0.Select()
                     Exit Sub
                 End If
                 newTable.name = txtTableName.Text
@@ -206,8 +205,9 @@ Public Class SettingsDialog
     End Sub
 
     Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
-        ' In "Save Table" mode, Cancel only leaves that mode, puts the selected table back on
-        ' screen, and the dialog stays open.
+        ' In "Save Table" mode, Cancel leaves that mode and enables the table list again, so it
+        ' works the next time the dialog is shown. The button's DialogResult still closes the
+        ' dialog.
         If OK_Button.Text = "OK" Then
             Me.DialogResult = DialogResult.Cancel
             dtRequests.Dispose()
@@ -217,8 +217,6 @@ Public Class SettingsDialog
             OK_Button.Text = "OK"
             txtTableName.Enabled = False
             lstTables.Enabled = True
-            prevSelectedTableIndex = -1
-            If lstTables.SelectedIndex >= 0 Then lstTables_SelectedIndexChanged(0, System.EventArgs.Empty)
         End If
     End Sub
 

@@ -135,7 +135,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub TheFirstTableCanBeRemovedAndCancellingANewTableKeepsTheShownOne()
+    Public Sub TheFirstTableCanBeRemovedAndCancellingANewTableKeepsTheListWorking()
         Dim f = StartProgram()
         Try
             ShowSettings(f, Sub(d)
@@ -149,10 +149,13 @@ Public Class SettingsTests
             Assert.Equal({"Fuel", "x/8"}, {f.currentEcuSettings.tableAt(0).name, f.currentEcuSettings.tableAt(0).scalingToDisplay})
             ShowSettings(f, Sub(d)
                                 d.SettingsTab.SelectedTab = d.SettingsTabEcu
-                                d.lstTables.SelectedIndex = 1
                                 d.btnAddTable.PerformClick()
                                 d.Cancel_Button.PerformClick()
+                            End Sub)
+            ShowSettings(f, Sub(d)
+                                d.SettingsTab.SelectedTab = d.SettingsTabEcu
                                 Assert.True(d.lstTables.Enabled)
+                                d.lstTables.SelectedIndex = 1
                                 Assert.Equal("Ignition", d.txtTableName.Text)
                                 d.OK_Button.PerformClick()
                             End Sub)
