@@ -837,7 +837,8 @@ Public Partial Class EvoLiveMap
                     'increment displacement according to how may addressed it took to get value
                     If equ.IndexOf("xh") = -1 Then
                         If currentEcuSettings.tableAt(tableIndex).isUint8 Then
-                            equ = equ.Replace("x", ramBuffer(displacement).ToString())
+                            hexVal = ramBuffer(displacement)
+                            equ = equ.Replace("x", hexVal.ToString())
                             displacement += 1
                         Else
                             ' 16-bit values are big-endian: bytes 01 and 2C give 300.
@@ -865,7 +866,7 @@ Public Partial Class EvoLiveMap
                             dt.Rows(j)(i) = value
 
                         Catch ex As Exception
-                            dt.Rows(j)(i) = ramBuffer(displacement)
+                            dt.Rows(j)(i) = hexVal
                             ' A failed evaluation still puts a value in the cell and reports the
                             ' cell position, and the loop carries on.
                             setStatusLabelText("Error In Reading Table, at(" & i & "," & j & ")")

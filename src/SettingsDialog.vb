@@ -242,7 +242,7 @@ Public Class SettingsDialog
         txtFTDIDeviceID.Text = EvoLiveMap.ProgramSettings.FTDIDeviceID.ToString
 
         If Not EvoLiveMap.ProgramSettings.currentEcuHexFileLocation = "" Then
-            OpenRomDialog.InitialDirectory = Path.GetFullPath((EvoLiveMap.ProgramSettings.currentEcuHexFileLocation))
+            OpenRomDialog.InitialDirectory = Path.GetDirectoryName(Path.GetFullPath(EvoLiveMap.ProgramSettings.currentEcuHexFileLocation))
         Else
             OpenRomDialog.InitialDirectory = ""
         End If
