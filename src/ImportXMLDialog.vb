@@ -1,6 +1,3 @@
-Imports System.IO
-Imports System.Xml.Serialization
-
 ''' <summary>
 ''' Copies an ECU definition file into the definitions folder, so that Settings and LoadECUDialog
 ''' list it. A file that does not load as a definition is refused.

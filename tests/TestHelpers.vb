@@ -1,5 +1,3 @@
-Imports System.Xml.Serialization
-
 ''' <summary>
 ''' Lays out a working folder as the program expects it (settings.xml and a definitions folder with
 ''' a test ECU marked default), starts the main form's default instance there, and pumps its
