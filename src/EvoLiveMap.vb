@@ -31,8 +31,7 @@ Public Partial Class EvoLiveMap
 
     ''' <summary>
     ''' Tabs 0 and 1 are the graph and smoothing pages, and table j sits on tab j +
-    ''' CONSTInfoTabCount. Several handlers test SelectedIndex &gt;= 2 directly, so they must change
-    ''' together with this value.
+    ''' CONSTInfoTabCount.
     ''' </summary>
     Private Const CONSTInfoTabCount As Integer = 2
 
@@ -74,7 +73,7 @@ Public Partial Class EvoLiveMap
         Dim s As XmlSerializer = New System.Xml.Serialization.XmlSerializer(GetType(Settings), New System.Type() {GetType(System.Data.DataTable), GetType(System.Drawing.Color)})
 
         'Open a file for writing
-        Dim fs As New FileStream(Me.CONST_SettingsFN, FileMode.Create)
+        Dim fs As New FileStream(CONST_SettingsFN, FileMode.Create)
 
         dmaIO.endFTDIPort()
         s.Serialize(fs, ProgramSettings)
@@ -108,8 +107,8 @@ Public Partial Class EvoLiveMap
 
         Dim fileName As String
 
-        If File.Exists(Me.CONST_SettingsFN) Then
-            fileName = Me.CONST_SettingsFN
+        If File.Exists(CONST_SettingsFN) Then
+            fileName = CONST_SettingsFN
             Dim s As XmlSerializer = New System.Xml.Serialization.XmlSerializer(GetType(Settings), New System.Type() {GetType(System.Data.DataTable), GetType(System.Drawing.Color)})
             Dim fs As System.IO.FileStream = New FileStream(fileName, FileMode.Open)
 
@@ -165,7 +164,7 @@ Public Partial Class EvoLiveMap
             .XAxis.Title.IsVisible = False
             .YAxis.Title.IsVisible = False
 
-            CType(.YAxis.MajorGrid, MinorGrid).IsVisible = True
+            .YAxis.MajorGrid.IsVisible = True
             .Chart.Fill.IsVisible = False
 
             ZedGraphControl1.IsShowHScrollBar = True
@@ -311,7 +310,6 @@ Public Partial Class EvoLiveMap
 
 
     Private Sub setupLogToScreen()
-        Dim textRowsSet As Integer = 0
         panelLog2Screen.Controls.Clear()
         txtRequestsLogged.Clear()
 
@@ -333,7 +331,6 @@ Public Partial Class EvoLiveMap
                 panelLog2Screen.Controls.Add(lblReq)
                 panelLog2Screen.Controls.Add(txtReq)
                 txtRequestsLogged.Add(txtReq)
-                textRowsSet = textRowsSet + 1
 
             End If
         Next
@@ -444,8 +441,7 @@ Public Partial Class EvoLiveMap
 
 
             ' Index 0 holds the timestamp, so request i is read at i + 1.
-            Dim loggedVals(currentEcuSettings.totalRequests() + 1) As Single 'as one spare value for timemark
-            loggedVals = dmaIO.results
+            Dim loggedVals() As Single = dmaIO.results
 
             'log2Screen
             If Not SplitContainer1.Panel2Collapsed Then
@@ -479,15 +475,15 @@ Public Partial Class EvoLiveMap
     ''' </summary>
     Private Sub graphing(ByRef loggedVals() As Single)
         'Remember the First Value In Loggedvals Is the Local Timestamp
-        Dim truGraphidx As Integer = 0
+        Dim curveIdx As Integer = 0
         For i As Integer = 0 To currentEcuSettings.totalRequests() - 1
             If currentEcuSettings.requestAt(i).isGraphed Then
                 ' The plotted value is the raw reading times graphMultiplier, then rounded: 3000
                 ' at 0.5 plots 1500.
-                Dim pointsList As ZedGraph.IPointListEdit = ZedGraphControl1.GraphPane.CurveList(truGraphidx).Points
+                Dim pointsList As ZedGraph.IPointListEdit = ZedGraphControl1.GraphPane.CurveList(curveIdx).Points
                 'add New data point
                 pointsList.Add(pointIndex, Round((loggedVals(i + 1) * currentEcuSettings.requestAt(i).graphMultiplier), currentEcuSettings.requestAt(i).rounding))
-                truGraphidx += 1
+                curveIdx += 1
             End If
         Next
 
@@ -695,7 +691,7 @@ Public Partial Class EvoLiveMap
     Private Sub tabLiveMaps_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles tabLiveMaps.SelectedIndexChanged
         ToolStripSeparator2.Visible = True
 
-        If tabLiveMaps.SelectedIndex >= 2 Then
+        If tabLiveMaps.SelectedIndex >= CONSTInfoTabCount Then
             btnReadRam.Visible = True
             btnWriteRam.Visible = True
 
@@ -755,7 +751,7 @@ Public Partial Class EvoLiveMap
     End Sub
 
     Private Sub cmdClear_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdClear.Click
-        If tabLiveMaps.SelectedIndex >= 2 Then
+        If tabLiveMaps.SelectedIndex >= CONSTInfoTabCount Then
             Dim tableIdx As Integer = tabLiveMaps.SelectedIndex - CONSTInfoTabCount
 
             For i As Integer = 0 To dgvTables(tableIdx).ColumnCount - 1
@@ -771,7 +767,7 @@ Public Partial Class EvoLiveMap
     End Sub
 
     Private Sub btnReadRam_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnReadRam.Click
-        If tabLiveMaps.SelectedIndex >= 2 Then
+        If tabLiveMaps.SelectedIndex >= CONSTInfoTabCount Then
             Dim tableIndex As Integer = tabLiveMaps.SelectedIndex - CONSTInfoTabCount
             readLiveRam(tableIndex)
         End If
@@ -802,27 +798,26 @@ Public Partial Class EvoLiveMap
     ''' Fills dtTables(tableIndex) from a buffer laid out as readLiveRam requested. MUT REQUESTS
     ''' uses 4 bytes per entry; other tables use 1 or 2 bytes per cell, depending on isUint8.
     ''' </summary>
-    Private Sub evoDMIO_resultsReadEventHandler(ByVal ramBuffer() As Byte, ByVal tableIndex As Integer) Handles dmaIO.resultsReadEvent
+    Private Sub dmaIO_resultsReadEvent(ByVal ramBuffer() As Byte, ByVal tableIndex As Integer) Handles dmaIO.resultsReadEvent
         'display reading to screen
         Dim totalItems As Integer = currentEcuSettings.tableAt(tableIndex).totalXElement * currentEcuSettings.tableAt(tableIndex).totalYElement()
 
         Dim displacement As Integer = 0
         Dim dt As DataTable
-        Dim weirdString As String = ""
+        Dim mutEntryHex As String = ""
         dt = dtTables(tableIndex)
 
         If UCase(currentEcuSettings.tableAt(tableIndex).name) = "MUT REQUESTS" Then
             For i As Integer = 0 To currentEcuSettings.tableAt(tableIndex).totalYElement - 1
                 For j As Integer = 0 To currentEcuSettings.tableAt(tableIndex).totalXElement - 1
-                    weirdString = ""
                     ' Only bytes 2 and 3 of each 4-byte entry are shown, each padded to two
                     ' digits. Bytes 1A and 05 give "1A05"; bytes 05 and 1A give "051A".
                     If ramBuffer(displacement + 3) < 16 Then
-                        weirdString = Hex(ramBuffer(displacement + 2)).PadLeft(2, "0"c) & "0" & Hex(ramBuffer(displacement + 3))
+                        mutEntryHex = Hex(ramBuffer(displacement + 2)).PadLeft(2, "0"c) & "0" & Hex(ramBuffer(displacement + 3))
                     Else
-                        weirdString = Hex(ramBuffer(displacement + 2)).PadLeft(2, "0"c) & Hex(ramBuffer(displacement + 3))
+                        mutEntryHex = Hex(ramBuffer(displacement + 2)).PadLeft(2, "0"c) & Hex(ramBuffer(displacement + 3))
                     End If
-                    dt.Rows(i)(j) = weirdString
+                    dt.Rows(i)(j) = mutEntryHex
                     displacement = displacement + 4
                 Next
             Next
@@ -890,7 +885,7 @@ Public Partial Class EvoLiveMap
     End Sub
 
     Private Sub btnWriteRam_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnWriteRam.Click
-        If tabLiveMaps.SelectedIndex >= 2 Then
+        If tabLiveMaps.SelectedIndex >= CONSTInfoTabCount Then
             writeLiveRam(dtTables(tabLiveMaps.SelectedIndex - CONSTInfoTabCount), currentEcuSettings.tableAt(tabLiveMaps.SelectedIndex - CONSTInfoTabCount))
         End If
     End Sub
@@ -902,7 +897,7 @@ Public Partial Class EvoLiveMap
     Private Sub writeLiveRam(ByRef dtTemp As DataTable, ByRef tTemp As Tables)
         Dim j As Integer = 0
         Dim bytesToWrite(tTemp.totalXElement() * tTemp.totalYElement() - 1) As Byte
-        Dim weirdString As String = ""
+        Dim mutEntryHex As String = ""
         Dim ramStartAddress As String = tTemp.address0 & tTemp.address1 & tTemp.address2 & tTemp.address3
 
         If tTemp.isUint8 = False Then
@@ -916,11 +911,11 @@ Public Partial Class EvoLiveMap
             Try
                 For i As Integer = 0 To tTemp.totalYElement - 1
                     For k As Integer = 0 To tTemp.totalXElement - 1
-                        weirdString = dtTemp.Rows(i)(k)
-                        bytesToWrite(j) = CByte(Val("&hFF"))
-                        bytesToWrite(j + 1) = CByte(Val("&hFF"))
-                        bytesToWrite(j + 2) = CByte(Val("&h" & weirdString.Substring(0, 2)))
-                        bytesToWrite(j + 3) = CByte(Val("&h" & weirdString.Substring(2, 2)))
+                        mutEntryHex = dtTemp.Rows(i)(k)
+                        bytesToWrite(j) = &HFF
+                        bytesToWrite(j + 1) = &HFF
+                        bytesToWrite(j + 2) = CByte(Val("&h" & mutEntryHex.Substring(0, 2)))
+                        bytesToWrite(j + 3) = CByte(Val("&h" & mutEntryHex.Substring(2, 2)))
                         j = j + 4
                     Next
                 Next
@@ -1075,7 +1070,7 @@ Public Partial Class EvoLiveMap
         hotKeyWasDown = keyDown
     End Sub
 
-    Public Sub evoDMIO_messageEventHandler(ByVal message As String) Handles dmaIO.messageEvent
+    Public Sub dmaIO_messageEvent(ByVal message As String) Handles dmaIO.messageEvent
         ' Invoke runs setStatusLabelText on the form's thread, since controls must only be changed
         ' there.
         Invoke(New setStatusLabelTextDelegate(AddressOf setStatusLabelText), New Object() {message})
@@ -1188,7 +1183,6 @@ Public Partial Class EvoLiveMap
     End Sub
 
     Private Sub cmdLoadIgnAS_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdLoadIgnAS.Click
-        Dim newrow As New DataGridViewRow
         dgvTables(ignTableIdx).ClearSelection()
         ' Commits any open edit so the copy holds the grid's latest values.
         dgvTables(ignTableIdx).EndEdit()
@@ -1217,7 +1211,6 @@ Public Partial Class EvoLiveMap
     ''' further, while colours still compare with the original.
     ''' </summary>
     Private Sub autoSmooth(ByVal rounding As Byte, ByRef originalTable As DataTable)
-        Dim tableVal(9) As Single
         Dim upperLeft, upper, upperRight, leftCell, centreCell, rightCell, lowerLeft, lower, lowerRight, average As Single
         Dim row As Integer
         Dim col As Integer
@@ -1225,9 +1218,9 @@ Public Partial Class EvoLiveMap
         ' Every cell is checked before anything changes, so one empty cell leaves the whole table
         ' untouched.
         Try
-            For row = 0 To dtAutoSmoothing.Columns.Count - 1
-                For col = 0 To dtAutoSmoothing.Rows.Count - 1
-                    If IsDBNull(dtAutoSmoothing.Rows(col)(row)) Then
+            For col = 0 To dtAutoSmoothing.Columns.Count - 1
+                For row = 0 To dtAutoSmoothing.Rows.Count - 1
+                    If IsDBNull(dtAutoSmoothing.Rows(row)(col)) Then
                         setStatusLabelText("Smoothing Table Empty")
                         Exit Sub
                     End If
@@ -1238,24 +1231,22 @@ Public Partial Class EvoLiveMap
             Exit Sub
         End Try
 
-        ' Here row walks the columns and col walks the rows, so dtAutoSmoothing.Rows(col)(row) is
-        ' the cell in grid column row, grid row col. Only interior cells are smoothed here; the
-        ' first row and the first column are never changed.
-        For row = 1 To dtAutoSmoothing.Columns.Count - 2
-            For col = 1 To dtAutoSmoothing.Rows.Count - 2
+        ' Only interior cells are smoothed here; the first row and the first column are never
+        ' changed.
+        For col = 1 To dtAutoSmoothing.Columns.Count - 2
+            For row = 1 To dtAutoSmoothing.Rows.Count - 2
                 ' Cells are replaced in place. The upper and left neighbours read here already
                 ' hold their smoothed values from earlier steps, while the lower and right ones
                 ' are still unsmoothed.
-                upperLeft = CSng(dtAutoSmoothing.Rows(col - 1)(row - 1))
-                upper = CSng(dtAutoSmoothing.Rows(col - 1)(row))
-                leftCell = CSng(dtAutoSmoothing.Rows(col)(row - 1))
-                centreCell = CSng(dtAutoSmoothing.Rows(col)(row))
-                rightCell = CSng(dtAutoSmoothing.Rows(col)(row + 1))
-                upperRight = CSng(dtAutoSmoothing.Rows(col - 1)(row + 1))
-                lowerRight = CSng(dtAutoSmoothing.Rows(col + 1)(row + 1))
-                lowerLeft = CSng(dtAutoSmoothing.Rows(col + 1)(row - 1))
-                lower = CSng(dtAutoSmoothing.Rows(col + 1)(row))
-                lowerRight = CSng(dtAutoSmoothing.Rows(col + 1)(row + 1))
+                upperLeft = CSng(dtAutoSmoothing.Rows(row - 1)(col - 1))
+                upper = CSng(dtAutoSmoothing.Rows(row - 1)(col))
+                leftCell = CSng(dtAutoSmoothing.Rows(row)(col - 1))
+                centreCell = CSng(dtAutoSmoothing.Rows(row)(col))
+                rightCell = CSng(dtAutoSmoothing.Rows(row)(col + 1))
+                upperRight = CSng(dtAutoSmoothing.Rows(row - 1)(col + 1))
+                lowerLeft = CSng(dtAutoSmoothing.Rows(row + 1)(col - 1))
+                lower = CSng(dtAutoSmoothing.Rows(row + 1)(col))
+                lowerRight = CSng(dtAutoSmoothing.Rows(row + 1)(col + 1))
 
                 'calculate an average
                 average = (centreCell + centreCell + upperLeft + upper + upperRight + leftCell + centreCell + rightCell + lowerLeft + lower + lowerRight) / 11.0!
@@ -1264,80 +1255,80 @@ Public Partial Class EvoLiveMap
                 ' all. Example: neighbours all 10 and centre 21 give (63 + 80) / 11 = 13. Green
                 ' marks a value lowered against originalTable and red one raised; the tooltip
                 ' holds the difference, -8 here.
-                If Round(average, rounding) < originalTable.Rows(col)(row) Then
-                    dgvAutoSmoothing.Item(row, col).Style.BackColor = Color.Green
-                    dgvAutoSmoothing.Item(row, col).ToolTipText = Round(average, rounding) - originalTable.Rows(col)(row)
+                If Round(average, rounding) < originalTable.Rows(row)(col) Then
+                    dgvAutoSmoothing.Item(col, row).Style.BackColor = Color.Green
+                    dgvAutoSmoothing.Item(col, row).ToolTipText = Round(average, rounding) - originalTable.Rows(row)(col)
 
-                ElseIf Round(average, rounding) > originalTable.Rows(col)(row) Then
-                    dgvAutoSmoothing.Item(row, col).Style.BackColor = Color.Red
-                    dgvAutoSmoothing.Item(row, col).ToolTipText = Round(average, rounding) - originalTable.Rows(col)(row)
+                ElseIf Round(average, rounding) > originalTable.Rows(row)(col) Then
+                    dgvAutoSmoothing.Item(col, row).Style.BackColor = Color.Red
+                    dgvAutoSmoothing.Item(col, row).ToolTipText = Round(average, rounding) - originalTable.Rows(row)(col)
 
                 Else
-                    dgvAutoSmoothing.Item(row, col).Style.BackColor = Color.FromArgb(255, 255, 255)
-                    dgvAutoSmoothing.Item(row, col).ToolTipText = ""
+                    dgvAutoSmoothing.Item(col, row).Style.BackColor = Color.FromArgb(255, 255, 255)
+                    dgvAutoSmoothing.Item(col, row).ToolTipText = ""
 
                 End If
-                dtAutoSmoothing.Rows(col)(row) = Round(average, rounding)
+                dtAutoSmoothing.Rows(row)(col) = Round(average, rounding)
             Next
         Next
 
-        'bottom row, col is left on the last row by the loop above
-        For row = 1 To dtAutoSmoothing.Columns.Count - 2
+        'bottom row, row is left on the last row by the loop above
+        For col = 1 To dtAutoSmoothing.Columns.Count - 2
             ' The bottom edge has no lower neighbours: the centre counts three times plus five
             ' neighbours, divided by 8.
-            upperLeft = CSng(dtAutoSmoothing.Rows(dtAutoSmoothing.Rows.Count - 2)(row - 1))
-            upper = CSng(dtAutoSmoothing.Rows(dtAutoSmoothing.Rows.Count - 2)(row))
-            upperRight = CSng(dtAutoSmoothing.Rows(dtAutoSmoothing.Rows.Count - 2)(row + 1))
-            leftCell = CSng(dtAutoSmoothing.Rows(dtAutoSmoothing.Rows.Count - 1)(row - 1))
-            centreCell = CSng(dtAutoSmoothing.Rows(dtAutoSmoothing.Rows.Count - 1)(row))
-            rightCell = CSng(dtAutoSmoothing.Rows(dtAutoSmoothing.Rows.Count - 1)(row + 1))
+            upperLeft = CSng(dtAutoSmoothing.Rows(dtAutoSmoothing.Rows.Count - 2)(col - 1))
+            upper = CSng(dtAutoSmoothing.Rows(dtAutoSmoothing.Rows.Count - 2)(col))
+            upperRight = CSng(dtAutoSmoothing.Rows(dtAutoSmoothing.Rows.Count - 2)(col + 1))
+            leftCell = CSng(dtAutoSmoothing.Rows(dtAutoSmoothing.Rows.Count - 1)(col - 1))
+            centreCell = CSng(dtAutoSmoothing.Rows(dtAutoSmoothing.Rows.Count - 1)(col))
+            rightCell = CSng(dtAutoSmoothing.Rows(dtAutoSmoothing.Rows.Count - 1)(col + 1))
 
             'calculate an average
             average = (centreCell + centreCell + upperLeft + upper + upperRight + leftCell + centreCell + rightCell) / 8.0!
 
-            If Round(average, rounding) < originalTable.Rows(col)(row) Then
-                dgvAutoSmoothing.Item(row, col).Style.BackColor = Color.Green
-                dgvAutoSmoothing.Item(row, col).ToolTipText = Round(average, rounding) - originalTable.Rows(col)(row)
+            If Round(average, rounding) < originalTable.Rows(row)(col) Then
+                dgvAutoSmoothing.Item(col, row).Style.BackColor = Color.Green
+                dgvAutoSmoothing.Item(col, row).ToolTipText = Round(average, rounding) - originalTable.Rows(row)(col)
 
-            ElseIf Round(average, rounding) > originalTable.Rows(col)(row) Then
-                dgvAutoSmoothing.Item(row, col).Style.BackColor = Color.Red
-                dgvAutoSmoothing.Item(row, col).ToolTipText = Round(average, rounding) - originalTable.Rows(col)(row)
+            ElseIf Round(average, rounding) > originalTable.Rows(row)(col) Then
+                dgvAutoSmoothing.Item(col, row).Style.BackColor = Color.Red
+                dgvAutoSmoothing.Item(col, row).ToolTipText = Round(average, rounding) - originalTable.Rows(row)(col)
 
             Else
-                dgvAutoSmoothing.Item(row, col).Style.BackColor = Color.FromArgb(255, 255, 255)
-                dgvAutoSmoothing.Item(row, col).ToolTipText = ""
+                dgvAutoSmoothing.Item(col, row).Style.BackColor = Color.FromArgb(255, 255, 255)
+                dgvAutoSmoothing.Item(col, row).ToolTipText = ""
             End If
 
-            dtAutoSmoothing.Rows(col)(row) = Round(average, rounding)
+            dtAutoSmoothing.Rows(row)(col) = Round(average, rounding)
         Next
 
-        'last column, row is left on it by the loop above
-        For col = 1 To dtAutoSmoothing.Rows.Count - 2
+        'last column, col is left on it by the loop above
+        For row = 1 To dtAutoSmoothing.Rows.Count - 2
             ' The last column has no right neighbours and uses the same 3-plus-5 weighting over 8.
             ' Its top and bottom cells are left as they were.
-            upperLeft = CSng(dtAutoSmoothing.Rows(col - 1)(row - 1))
-            upper = CSng(dtAutoSmoothing.Rows(col - 1)(row))
-            leftCell = CSng(dtAutoSmoothing.Rows(col)(row - 1))
-            centreCell = CSng(dtAutoSmoothing.Rows(col)(row))
-            lowerLeft = CSng(dtAutoSmoothing.Rows(col + 1)(row - 1))
-            lower = CSng(dtAutoSmoothing.Rows(col + 1)(row))
+            upperLeft = CSng(dtAutoSmoothing.Rows(row - 1)(col - 1))
+            upper = CSng(dtAutoSmoothing.Rows(row - 1)(col))
+            leftCell = CSng(dtAutoSmoothing.Rows(row)(col - 1))
+            centreCell = CSng(dtAutoSmoothing.Rows(row)(col))
+            lowerLeft = CSng(dtAutoSmoothing.Rows(row + 1)(col - 1))
+            lower = CSng(dtAutoSmoothing.Rows(row + 1)(col))
 
             'calculate an average
             average = (centreCell + centreCell + upperLeft + upper + leftCell + centreCell + lowerLeft + lower) / 8.0!
 
-            If Round(average, rounding) < originalTable.Rows(col)(row) Then
-                dgvAutoSmoothing.Item(row, col).Style.BackColor = Color.Green
-                dgvAutoSmoothing.Item(row, col).ToolTipText = Round(average, rounding) - originalTable.Rows(col)(row)
+            If Round(average, rounding) < originalTable.Rows(row)(col) Then
+                dgvAutoSmoothing.Item(col, row).Style.BackColor = Color.Green
+                dgvAutoSmoothing.Item(col, row).ToolTipText = Round(average, rounding) - originalTable.Rows(row)(col)
 
-            ElseIf Round(average, rounding) > originalTable.Rows(col)(row) Then
-                dgvAutoSmoothing.Item(row, col).Style.BackColor = Color.Red
-                dgvAutoSmoothing.Item(row, col).ToolTipText = Round(average, rounding) - originalTable.Rows(col)(row)
+            ElseIf Round(average, rounding) > originalTable.Rows(row)(col) Then
+                dgvAutoSmoothing.Item(col, row).Style.BackColor = Color.Red
+                dgvAutoSmoothing.Item(col, row).ToolTipText = Round(average, rounding) - originalTable.Rows(row)(col)
 
             Else
-                dgvAutoSmoothing.Item(row, col).Style.BackColor = Color.FromArgb(255, 255, 255)
-                dgvAutoSmoothing.Item(row, col).ToolTipText = ""
+                dgvAutoSmoothing.Item(col, row).Style.BackColor = Color.FromArgb(255, 255, 255)
+                dgvAutoSmoothing.Item(col, row).ToolTipText = ""
             End If
-            dtAutoSmoothing.Rows(col)(row) = Round(average, rounding)
+            dtAutoSmoothing.Rows(row)(col) = Round(average, rounding)
         Next
     End Sub
 
