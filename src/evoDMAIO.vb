@@ -138,7 +138,6 @@ Public Class EvoDMAIO
     Public Sub StartLoggingMUT()
         Dim output As Byte
         Dim timenow As TimeSpan
-        Dim tp As Integer
         Dim tempValue As Byte
         Dim replaceString As String
         Dim pos As Integer
@@ -272,8 +271,7 @@ Public Class EvoDMAIO
     Public ReadOnly Property RWBuffer() As Byte()
         Get
             rwlRWBuffer.EnterReadLock()
-            Dim outBuf(_RWbuffer.Count - 1) As Byte
-            outBuf = CType(_RWbuffer.Clone, Byte())
+            Dim outBuf As Byte() = CType(_RWbuffer.Clone, Byte())
             rwlRWBuffer.ExitReadLock()
             Return outBuf
         End Get
@@ -282,8 +280,7 @@ Public Class EvoDMAIO
     Public ReadOnly Property results() As Single()
         Get
             rwlResults.EnterReadLock()
-            Dim outBuf(_results.Count - 1) As Single
-            outBuf = CType(_results.Clone, Single())
+            Dim outBuf As Single() = CType(_results.Clone, Single())
             rwlResults.ExitReadLock()
             Return outBuf
         End Get
@@ -424,13 +421,10 @@ Public Class EvoDMAIO
         If FT_Status <> FT_OK Or count <> (_maxRequestID + 1) Then
             _stopThreadCMD = True
             RaiseEvent messageEvent("Request Read Error")
-        Else
-
         End If
     End Sub
 
     Private Sub readRamDMA()
-        Dim count As Integer = 0
         FT_Out_Buffer(0) = 225
         Write_Data_Bytes(1)
         Read_Data_Bytes(1)
@@ -454,7 +448,6 @@ Public Class EvoDMAIO
     End Sub
 
     Private Sub writeRamDMA()
-        Dim count As Integer = 0
         ' Large writes get 5000 ms timeouts, and the 500 ms setting is restored after the
         ' transfer.
         If _RWbuffer.Count > 1500 Then FT_Status = FT_SetTimeouts(FT_Handle, 5000, 5000)
@@ -534,7 +527,6 @@ Public Class EvoDMAIO
             Sleep(5)
         End While
         rwlRWBuffer.EnterWriteLock()
-        ReDim _RWbuffer(data.Count - 1)
         _RWbuffer = CType(data.Clone, Byte())
         _ramAddress = ramAddress
         _specialRequest = SpecialRequestEnum.WriteRam
@@ -551,7 +543,6 @@ Public Class EvoDMAIO
         ' holds the port.
         If _CurrentlyLogging = LoggerStatusEnum.Stopped Then
             openFTDIPort()
-            ReDim _RWbuffer(data.Count - 1)
             _RWbuffer = CType(data.Clone, Byte())
             _ramAddress = ramAddress
             Try
