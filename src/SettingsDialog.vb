@@ -64,7 +64,7 @@ Public Class SettingsDialog
                                 End If
 
                                 If IsDBNull(dtRequests.Rows(i).Item("Rounding")) Then
-                                    byteRounding = "0"
+                                    byteRounding = 0
                                 Else
                                     byteRounding = dtRequests.Rows(i).Item("Rounding")
                                 End If
@@ -128,7 +128,6 @@ Public Class SettingsDialog
             Me.Close()
         ElseIf OK_Button.Text = "Save Table" Then
             Dim newTable As New Tables
-            Dim strElement As String
 
             If Not txtTableName.Text = "" Then
                 ' Names are compared exactly, so names that differ only in case count as different
@@ -176,8 +175,7 @@ Public Class SettingsDialog
                 End If
                 newTable.isaFlipper = chkFlipper.Checked
                 For i As Integer = 0 To lstXElements.Items.Count - 1 Step 1
-                    strElement = lstXElements.Items.Item(i).ToString
-                    newTable.xElements.Add(strElement)
+                    newTable.xElements.Add(lstXElements.Items.Item(i).ToString)
                 Next
 
                 For i As Integer = 0 To lstYElements.Items.Count - 1 Step 1
@@ -260,8 +258,8 @@ Public Class SettingsDialog
 
         For i As Integer = 0 To EvoLiveMap.currentEcuSettings.requests.Count - 1 Step +1
             Dim newRow As DataRow = dtRequests.NewRow()
-            newRow.Item("Request Discription") = CType(EvoLiveMap.currentEcuSettings.requests(i), Requests).requestDisc
-            newRow.Item("Request ID") = CType(EvoLiveMap.currentEcuSettings.requests(i), Requests).requestID
+            newRow.Item("Request Discription") = EvoLiveMap.currentEcuSettings.requestAt(i).requestDisc
+            newRow.Item("Request ID") = EvoLiveMap.currentEcuSettings.requestAt(i).requestID
             newRow.Item("Unit") = EvoLiveMap.currentEcuSettings.requestAt(i).unit
             newRow.Item("Evaluation Function") = EvoLiveMap.currentEcuSettings.requestAt(i).evalFunction
             newRow.Item("Rounding") = EvoLiveMap.currentEcuSettings.requestAt(i).rounding
@@ -290,7 +288,7 @@ Public Class SettingsDialog
 
         ' Names are listed in table-list order, so list index and table index match.
         For i As Integer = 0 To EvoLiveMap.currentEcuSettings.totalTables - 1 Step 1
-            lstTables.Items.Add(CType(EvoLiveMap.currentEcuSettings.tableList(i), Tables).name)
+            lstTables.Items.Add(EvoLiveMap.currentEcuSettings.tableAt(i).name)
         Next
 
         clearTablesScreen()
@@ -328,10 +326,8 @@ Public Class SettingsDialog
     End Sub
 
     Private Sub btnChooseHexLocation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnChooseHexLocation.Click
-        Dim strSelectedFileName As String
         If OpenRomDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            strSelectedFileName = OpenRomDialog.FileName
-            txtHexFileLocation.Text = strSelectedFileName
+            txtHexFileLocation.Text = OpenRomDialog.FileName
         End If
         ' The file dialog can change the process's current directory. loadXMLFileNames builds its
         ' path from the current directory, so it is put back to the startup directory.
@@ -388,7 +384,7 @@ Public Class SettingsDialog
     End Sub
 
     Private Sub lstTables_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstTables.SelectedIndexChanged
-        Dim i, index, iX, iY As Integer
+        Dim index, iX, iY As Integer
         ' While a new table is being entered the list is disabled, and selection changes are
         ' ignored, as they are once the last table is removed.
         If lstTables.Enabled = True And lstTables.Items.Count > 0 Then
@@ -423,7 +419,7 @@ Public Class SettingsDialog
             Else
                 cmbDataType.SelectedIndex = 1
             End If
-            txtTableName.Text = CType(EvoLiveMap.currentEcuSettings.tableList(index), Tables).name
+            txtTableName.Text = EvoLiveMap.currentEcuSettings.tableAt(index).name
             chkFlipper.Checked = EvoLiveMap.currentEcuSettings.tableAt(index).isaFlipper
             ' The four stored bytes are joined back into the single 8-character string that the
             ' split above expects.
@@ -432,12 +428,12 @@ Public Class SettingsDialog
             lstXElements.Items.Clear()
             lstYElements.Items.Clear()
 
-            For iX = 0 To CType(EvoLiveMap.currentEcuSettings.tableList(index), Tables).xElements.Count - 1
-                lstXElements.Items.Add(CType(EvoLiveMap.currentEcuSettings.tableList(index), Tables).xElements(iX))
+            For iX = 0 To EvoLiveMap.currentEcuSettings.tableAt(index).xElements.Count - 1
+                lstXElements.Items.Add(EvoLiveMap.currentEcuSettings.tableAt(index).xElements(iX))
             Next
 
-            For iY = 0 To CType(EvoLiveMap.currentEcuSettings.tableList(index), Tables).yElements.Count - 1
-                lstYElements.Items.Add(CType(EvoLiveMap.currentEcuSettings.tableList(index), Tables).yElements(iY))
+            For iY = 0 To EvoLiveMap.currentEcuSettings.tableAt(index).yElements.Count - 1
+                lstYElements.Items.Add(EvoLiveMap.currentEcuSettings.tableAt(index).yElements(iY))
             Next
 
             txtAddr0.Select()
@@ -449,14 +445,14 @@ Public Class SettingsDialog
 
     Private Sub btnXAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnXAdd.Click
 
-        Dim sink As String = InputBox("Enter Value:", , )
+        Dim newValue As String = InputBox("Enter Value:", , )
 
         ' With an item selected, the new value goes in before it. Otherwise it is appended at the
         ' end.
         If lstXElements.SelectedIndex = -1 Then
-            lstXElements.Items.Add(sink)
+            lstXElements.Items.Add(newValue)
         Else
-            lstXElements.Items.Insert(lstXElements.SelectedIndex, sink)
+            lstXElements.Items.Insert(lstXElements.SelectedIndex, newValue)
         End If
     End Sub
 
@@ -469,14 +465,14 @@ Public Class SettingsDialog
     End Sub
 
     Private Sub btnYAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnYAdd.Click
-        Dim sink As String = InputBox("Enter Value:", , )
+        Dim newValue As String = InputBox("Enter Value:", , )
 
         ' With an item selected, the new value goes in before it. Otherwise it is appended at the
         ' end.
         If lstYElements.SelectedIndex = -1 Then
-            lstYElements.Items.Add(sink)
+            lstYElements.Items.Add(newValue)
         Else
-            lstYElements.Items.Insert(lstYElements.SelectedIndex, sink)
+            lstYElements.Items.Insert(lstYElements.SelectedIndex, newValue)
         End If
     End Sub
 
@@ -489,7 +485,7 @@ Public Class SettingsDialog
     End Sub
 
     Private Sub saveCurrentTableSettings(ByVal index As Integer)
-        Dim i, iX, iY As Integer
+        Dim iX, iY As Integer
         If index < 0 Then
             Exit Sub
         End If
@@ -519,15 +515,15 @@ Public Class SettingsDialog
 
             ' Both axis lists are replaced wholesale by the list box contents, in their displayed
             ' order.
-            CType(EvoLiveMap.currentEcuSettings.tableList(index), Tables).xElements.Clear()
-            CType(EvoLiveMap.currentEcuSettings.tableList(index), Tables).yElements.Clear()
+            EvoLiveMap.currentEcuSettings.tableAt(index).xElements.Clear()
+            EvoLiveMap.currentEcuSettings.tableAt(index).yElements.Clear()
 
             For iX = 0 To lstXElements.Items.Count - 1
-                CType(EvoLiveMap.currentEcuSettings.tableList(index), Tables).xElements.Add(lstXElements.Items(iX))
+                EvoLiveMap.currentEcuSettings.tableAt(index).xElements.Add(lstXElements.Items(iX))
             Next
 
             For iY = 0 To lstYElements.Items.Count - 1
-                CType(EvoLiveMap.currentEcuSettings.tableList(index), Tables).yElements.Add(lstYElements.Items(iY))
+                EvoLiveMap.currentEcuSettings.tableAt(index).yElements.Add(lstYElements.Items(iY))
             Next
         End If
     End Sub
@@ -693,7 +689,7 @@ Public Class SettingsDialog
         End If
     End Sub
 
-    Private Sub clearHelpLabelHandler(ByVal sendar As Object, ByVal e As System.EventArgs)
+    Private Sub clearHelpLabelHandler(ByVal sender As Object, ByVal e As System.EventArgs)
         lblHelp.Text = ""
     End Sub
 
