@@ -122,15 +122,15 @@ Public Class EcuDefinations
         ' The default "load" request is logged to disk only, is not graphed, and keeps a
         ' multiplier of 1.
         addRequest("load", "1", "%", 0, "x", True, False, False, 1.0)
-        Dim tempTable1 As New Tables()
-        tempTable1.name = "MUT Requests"
-        addTable(tempTable1)
-        tempTable1 = New Tables()
-        tempTable1.name = "Fuel"
-        addTable(tempTable1)
-        tempTable1 = New Tables()
-        tempTable1.name = "Ignition"
-        addTable(tempTable1)
+        Dim newTable As New Tables()
+        newTable.name = "MUT Requests"
+        addTable(newTable)
+        newTable = New Tables()
+        newTable.name = "Fuel"
+        addTable(newTable)
+        newTable = New Tables()
+        newTable.name = "Ignition"
+        addTable(newTable)
 
     End Sub
 

@@ -386,8 +386,8 @@ Public Class AutoTune
 
     End Sub
     Public Sub runTrace()
-        Dim load As Single
-        Dim rpm As Single
+        Dim meanReading As Single
+        Dim newValue As Single
         'Take the trace data and the target data and work out the amount that the fuel needs to change
         For yEl As Integer = 0 To _mapTable.totalYElement - 1
             For xEl As Integer = 0 To _mapTable.totalXElement - 1
@@ -396,48 +396,48 @@ Public Class AutoTune
                 ' Direct hits take precedence. The shared excess samples are used only when the
                 ' cell has fewer than minHitsForAt direct samples.
                 If _TraceArray(yEl, xEl).Count >= _ATSettings.minHitsForAt Then
-                    rpm = 0
+                    newValue = 0
                     For i As Integer = 0 To _TraceArray(yEl, xEl).Count - 1
-                        rpm = rpm + _TraceArray(yEl, xEl).Item(i)
+                        newValue = newValue + _TraceArray(yEl, xEl).Item(i)
                     Next
 
-                    load = rpm / _TraceArray(yEl, xEl).Count
-                    ' The variables are reused here: load holds the mean wideband reading for the
-                    ' cell and rpm becomes the new cell value, current * target / mean. For
-                    ' example, 12.0 * 12.5 / 13.0 gives about 11.54.
-                    rpm = _ATCurrentTable.Rows(yEl).Item(xEl) * _ATTargetTable.Rows(yEl).Item(xEl) / load
+                    meanReading = newValue / _TraceArray(yEl, xEl).Count
+                    ' newValue first sums the readings; meanReading is the mean wideband reading
+                    ' for the cell and newValue becomes the new cell value, current * target /
+                    ' mean. For example, 12.0 * 12.5 / 13.0 gives about 11.54.
+                    newValue = _ATCurrentTable.Rows(yEl).Item(xEl) * _ATTargetTable.Rows(yEl).Item(xEl) / meanReading
                     ' A change no larger than discardCloseToTargetVarianceValue is ignored, so the
                     ' cell keeps the current value copied in at the top of the loop.
-                    If Math.Abs(rpm - _ATCurrentTable.Rows(yEl).Item(xEl)) > _ATSettings.discardCloseToTargetVarianceValue Then
+                    If Math.Abs(newValue - _ATCurrentTable.Rows(yEl).Item(xEl)) > _ATSettings.discardCloseToTargetVarianceValue Then
                         ' A larger change is clamped to plus or minus
                         ' maxAcceptiableOutputVariance. For example, current 12.0, raw 11.0 and a
                         ' limit of 0.5 give 11.5.
-                        If Math.Abs(rpm - _ATCurrentTable.Rows(yEl).Item(xEl)) > _ATSettings.maxAcceptiableOutputVariance Then
-                            If rpm > _ATCurrentTable.Rows(yEl).Item(xEl) Then
-                                rpm = _ATCurrentTable.Rows(yEl).Item(xEl) + _ATSettings.maxAcceptiableOutputVariance
+                        If Math.Abs(newValue - _ATCurrentTable.Rows(yEl).Item(xEl)) > _ATSettings.maxAcceptiableOutputVariance Then
+                            If newValue > _ATCurrentTable.Rows(yEl).Item(xEl) Then
+                                newValue = _ATCurrentTable.Rows(yEl).Item(xEl) + _ATSettings.maxAcceptiableOutputVariance
                             Else
-                                rpm = _ATCurrentTable.Rows(yEl).Item(xEl) - _ATSettings.maxAcceptiableOutputVariance
+                                newValue = _ATCurrentTable.Rows(yEl).Item(xEl) - _ATSettings.maxAcceptiableOutputVariance
                             End If
                         End If
-                        _ATRecomendedTable.Rows(yEl)(xEl) = rpm
+                        _ATRecomendedTable.Rows(yEl)(xEl) = newValue
                     End If
                 ElseIf _TraceExcessArray(yEl, xEl).Count >= _ATSettings.minHitsForAt Then
-                    rpm = 0
+                    newValue = 0
                     For i As Integer = 0 To _TraceExcessArray(yEl, xEl).Count - 1
-                        rpm = rpm + _TraceExcessArray(yEl, xEl).Item(i)
+                        newValue = newValue + _TraceExcessArray(yEl, xEl).Item(i)
                     Next
 
-                    load = rpm / _TraceExcessArray(yEl, xEl).Count
-                    rpm = _ATCurrentTable.Rows(yEl).Item(xEl) * _ATTargetTable.Rows(yEl).Item(xEl) / load
-                    If Math.Abs(rpm - _ATCurrentTable.Rows(yEl).Item(xEl)) > _ATSettings.discardCloseToTargetVarianceValue Then
-                        If Math.Abs(rpm - _ATCurrentTable.Rows(yEl).Item(xEl)) > _ATSettings.maxAcceptiableOutputVariance Then
-                            If rpm > _ATCurrentTable.Rows(yEl).Item(xEl) Then
-                                rpm = _ATCurrentTable.Rows(yEl).Item(xEl) + _ATSettings.maxAcceptiableOutputVariance
+                    meanReading = newValue / _TraceExcessArray(yEl, xEl).Count
+                    newValue = _ATCurrentTable.Rows(yEl).Item(xEl) * _ATTargetTable.Rows(yEl).Item(xEl) / meanReading
+                    If Math.Abs(newValue - _ATCurrentTable.Rows(yEl).Item(xEl)) > _ATSettings.discardCloseToTargetVarianceValue Then
+                        If Math.Abs(newValue - _ATCurrentTable.Rows(yEl).Item(xEl)) > _ATSettings.maxAcceptiableOutputVariance Then
+                            If newValue > _ATCurrentTable.Rows(yEl).Item(xEl) Then
+                                newValue = _ATCurrentTable.Rows(yEl).Item(xEl) + _ATSettings.maxAcceptiableOutputVariance
                             Else
-                                rpm = _ATCurrentTable.Rows(yEl).Item(xEl) - _ATSettings.maxAcceptiableOutputVariance
+                                newValue = _ATCurrentTable.Rows(yEl).Item(xEl) - _ATSettings.maxAcceptiableOutputVariance
                             End If
                         End If
-                        _ATRecomendedTable.Rows(yEl)(xEl) = rpm
+                        _ATRecomendedTable.Rows(yEl)(xEl) = newValue
                     End If
                 End If
             Next

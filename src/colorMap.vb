@@ -32,7 +32,7 @@ Public Class colorMap
     Public Sub assignColour(ByVal idx As Integer, ByVal red As Integer, ByVal green As Integer, ByVal blue As Integer)
         ' Indexes outside 0 to 254 are ignored silently. Components outside 0 to 255 throw on
         ' conversion to Byte.
-        If idx >= 0 And idx <= 254 Then
+        If idx >= 0 And idx < MAX_SIZE Then
             _colourList(idx * 3) = red
             _colourList((idx * 3) + 1) = green
             _colourList((idx * 3) + 2) = blue
@@ -40,14 +40,12 @@ Public Class colorMap
     End Sub
 
     Public Function colourAt(ByVal index As Integer) As System.Drawing.Color
-        If index >= 0 And index <= 254 Then
+        If index >= 0 And index < MAX_SIZE Then
 
             Dim red As Byte = _colourList(index * 3)
             Dim green As Byte = _colourList((index * 3) + 1)
             Dim blue As Byte = _colourList((index * 3) + 2)
-            Dim colour As System.Drawing.Color
-            colour = Drawing.Color.FromArgb(red, green, blue)
-            Return colour
+            Return Drawing.Color.FromArgb(red, green, blue)
         Else
             ' Out-of-range indexes read as white rather than failing.
             Return Drawing.Color.White
@@ -64,7 +62,7 @@ Public Class colorMap
 
 
             ' Writes 767 bytes: all 255 colours plus two trailing bytes.
-            file.Write(_colourList, 0, (255 * 3) + 2)
+            file.Write(_colourList, 0, (MAX_SIZE * 3) + 2)
             file.Close()
         Catch ex As Exception
             MsgBox("exception " + ex.Message)

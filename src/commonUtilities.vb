@@ -69,8 +69,6 @@ Module CommonUtilities
 
         If boolWithFullPath = True Then
             returnStr = Path.GetDirectoryName(originalFileName) & "\" & returnStr & Path.GetExtension(originalFileName)
-        Else
-            returnStr = returnStr
         End If
 
         Return returnStr
@@ -162,8 +160,7 @@ Module CommonUtilities
                                ByRef originalTable As DataTable, _
                                ByRef destinationTable As DataTable, _
                                ByRef destinationDGV As DataGridView)
-        Dim cells(9) As Single
-        Dim z As Single, y As Single, tl As Single, bl As Single, br As Single, tr As Single, x As Single, l As Single, t As Single, b As Single, r As Single
+        Dim z As Single, tl As Single, bl As Single, br As Single, tr As Single, x As Single, l As Single, t As Single, b As Single, r As Single
         Dim i As Integer, j As Integer
         Try
             For i = 0 To destinationTable.Columns.Count - 1
@@ -186,7 +183,6 @@ Module CommonUtilities
                 x = CType(destinationTable.Rows(j).Item(i), Single)
                 r = CType(destinationTable.Rows(j).Item(i + 1), Single)
                 tr = CType(destinationTable.Rows(j - 1).Item(i + 1), Single)
-                br = CType(destinationTable.Rows(j + 1).Item(i + 1), Single)
                 bl = CType(destinationTable.Rows(j + 1).Item(i - 1), Single)
                 b = CType(destinationTable.Rows(j + 1).Item(i), Single)
                 br = CType(destinationTable.Rows(j + 1).Item(i + 1), Single)
