@@ -387,13 +387,6 @@ Public Class VDRData
         Me._endPointer = (Me._initialTime.Count - 1)
     End Sub
     Private Sub zTrimOnRPM()
-        Dim tempInt As Integer
-        Dim tempSingle As Single
-
-        For j As Integer = 1 To (Me._initialTime.Count - 1)
-            tempInt = (Me._initialRPM(j - 1) + Me._initialRPM(j)) / 2
-            tempSingle = (Me._initialTime(j - 1) + Me._initialTime(j)) / 2
-        Next
         Dim c As Integer = 1
 
         While c < Me._initialRPM.Count

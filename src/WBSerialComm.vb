@@ -103,9 +103,9 @@ Public Class WBSerialComm
     Public ReadOnly Property AFRValue() As Single
         Get
             rwlAfrValue.EnterReadLock()
-            Dim toRetrun As Single = _afrValue
+            Dim value As Single = _afrValue
             rwlAfrValue.ExitReadLock()
-            Return toRetrun
+            Return value
         End Get
     End Property
 

@@ -64,7 +64,7 @@ Public Class NewRequestDialog
         cbNewRequestType.ResumeLayout()
     End Sub
 
-    Public Function selectectedRequest() As Requests
+    Public Function selectedRequest() As Requests
         If cbNewRequestType.SelectedIndex < 0 Then
             Return Nothing
         End If

@@ -34,10 +34,10 @@ Public Class DialogTests
             dialog.txtRequestDescription.Text = "boost"
             dialog.txtAddressToLog.Text = "A7"
             WithModal(Sub() dialog.OK_Button.PerformClick(), Sub(box) box.Close())
-            Assert.Null(dialog.selectectedRequest().ramAddress)
+            Assert.Null(dialog.selectedRequest().ramAddress)
             dialog.txtAddressToLog.Text = "A700"
             dialog.OK_Button.PerformClick()
-            Assert.Equal("A700", dialog.selectectedRequest().ramAddress)
+            Assert.Equal("A700", dialog.selectedRequest().ramAddress)
         Finally
             dialog.Dispose()
         End Try
